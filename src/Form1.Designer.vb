@@ -89,7 +89,7 @@ Partial Class Form1
         'Form1
         '
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
-        Me.ClientSize = New System.Drawing.Size(77, 128)
+        Me.ClientSize = New System.Drawing.Size(77, 153)
         Me.ContextMenu = Me.ContextMenu1
         Me.ControlBox = False
         Me.Controls.Add(Me.Button1)
