@@ -4,14 +4,14 @@ Public Class Form1Tests
     Implements IDisposable
 
     Private program As Thread
-    Private form As Form1
+    Private popUp As Form1
 
     Private Sub Start(ByVal volume As String)
         If volume Is Nothing Then File.Delete("volume") Else File.WriteAllText("volume", volume)
         program = New Thread(AddressOf Form1.Main) With {.IsBackground = True}
         program.SetApartmentState(ApartmentState.STA)
         program.Start()
-        form = OpenForm("Form1")
+        popUp = OpenForm("Form1")
         ' Form1_Load hooks the tray icon's Click last of all, where the device is supported.
         If volume Is Nothing Then Return
         WaitFor(Function() TrayClick.GetValue(Tray) IsNot Nothing)
@@ -47,12 +47,12 @@ Public Class Form1Tests
     End Function
 
     Private Sub Use(ByVal action As Action)
-        form.Invoke(action)
+        popUp.Invoke(action)
     End Sub
 
     Private ReadOnly Property Tray As OpenNETCF.Windows.Forms.NotifyIcon
         Get
-            Return GetType(Form1).GetField("ni", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form)
+            Return GetType(Form1).GetField("ni", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(popUp)
         End Get
     End Property
 
@@ -68,13 +68,13 @@ Public Class Form1Tests
 
     Private Sub AssertAtBottomRight()
         Dim screen = Windows.Forms.Screen.PrimaryScreen.Bounds.Size
-        Assert.Equal(screen.Height - form.Height - 25, form.Top)
+        Assert.Equal(screen.Height - popUp.Height - 25, popUp.Top)
         ' Mono may widen the pop-up, 77 pixels wide in the designer, once it is placed.
-        Assert.InRange(screen.Width - form.Left, 77, form.Width)
+        Assert.InRange(screen.Width - popUp.Left, 77, popUp.Width)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If program.IsAlive Then Use(Sub() form.Close())
+        If program.IsAlive Then Use(Sub() popUp.Close())
         Assert.True(program.Join(10000))
         File.Delete("volume")
         Thread.Sleep(1000) ' lets the window manager settle before the next test's pop-up
@@ -86,7 +86,7 @@ Public Class Form1Tests
         Assert.True(Tray.Visible)
         Assert.Equal("Volume: 100%", Tray.Text)
         Assert.True(TrayShows(My.Resources.audio))
-        Assert.Equal(96, form.TrackBar1.Value)
+        Assert.Equal(96, popUp.TrackBar1.Value)
         AssertAtBottomRight()
     End Sub
 
@@ -100,24 +100,24 @@ Public Class Form1Tests
     <Fact>
     Public Sub TrayClickReadsVolumeAndShowsPopUp()
         Start("00000000")
-        Use(Sub() form.Visible = False)
+        Use(Sub() popUp.Visible = False)
         Thread.Sleep(500) ' lets the hidden pop-up's loss of focus come through
         File.WriteAllText("volume", "00008000")
         ClickTray()
-        Assert.Equal(48, form.TrackBar1.Value)
-        Assert.True(form.Visible)
+        Assert.Equal(48, popUp.TrackBar1.Value)
+        Assert.True(popUp.Visible)
         AssertAtBottomRight()
     End Sub
 
     <Fact>
     Public Sub SliderWritesBothChannelsAndTurnsIconAtZero()
         Start("FFFFFFFF")
-        Use(Sub() form.TrackBar1.Value = 48)
+        Use(Sub() popUp.TrackBar1.Value = 48)
         Assert.Equal("80008000", File.ReadAllText("volume"))
-        Use(Sub() form.TrackBar1.Value = 0)
+        Use(Sub() popUp.TrackBar1.Value = 0)
         Assert.Equal("00000000", File.ReadAllText("volume"))
         Assert.True(TrayShows(My.Resources.muted))
-        Use(Sub() form.TrackBar1.Value = 96)
+        Use(Sub() popUp.TrackBar1.Value = 96)
         Assert.Equal("FFFFFFFF", File.ReadAllText("volume"))
         Assert.True(TrayShows(My.Resources.audio))
     End Sub
@@ -125,39 +125,39 @@ Public Class Form1Tests
     <Fact>
     Public Sub MuteWritesZeroUntilClearedByUncheckOrTrayClick()
         Start("80008000")
-        Use(Sub() form.CheckBox1.CheckState = CheckState.Checked)
+        Use(Sub() popUp.CheckBox1.CheckState = CheckState.Checked)
         Assert.Equal("00000000", File.ReadAllText("volume"))
         Assert.True(TrayShows(My.Resources.muted))
-        Use(Sub() form.TrackBar1.Value = 72)
+        Use(Sub() popUp.TrackBar1.Value = 72)
         Assert.Equal("00000000", File.ReadAllText("volume"))
-        Use(Sub() form.CheckBox1.CheckState = CheckState.Unchecked)
+        Use(Sub() popUp.CheckBox1.CheckState = CheckState.Unchecked)
         Assert.Equal("BFFFBFFF", File.ReadAllText("volume"))
         Assert.True(TrayShows(My.Resources.audio))
-        Use(Sub() form.CheckBox1.CheckState = CheckState.Checked)
+        Use(Sub() popUp.CheckBox1.CheckState = CheckState.Checked)
         File.WriteAllText("volume", "00008000")
         ClickTray()
-        Assert.False(form.CheckBox1.Checked)
+        Assert.False(popUp.CheckBox1.Checked)
         Assert.Equal("80008000", File.ReadAllText("volume"))
     End Sub
 
     <Fact>
     Public Sub OpenAudioSettingsStartsControlPanel()
         Start("80008000")
-        Use(Sub() form.MenuItem1.PerformClick())
+        Use(Sub() popUp.MenuItem1.PerformClick())
     End Sub
 
     <Fact>
     Public Sub AboutTellsAuthor()
         Start("80008000")
-        Dim about = form.BeginInvoke(Sub() form.MenuItem2.PerformClick())
+        Dim about = popUp.BeginInvoke(Sub() popUp.MenuItem2.PerformClick())
         Assert.Equal("Made by Example Author (c) 2022" + vbCrLf + "http://author.example", CloseMessageBox())
-        form.EndInvoke(about)
+        popUp.EndInvoke(about)
     End Sub
 
     <Fact>
     Public Sub ExitClosesProgramAndTrayIcon()
         Start("80008000")
-        Use(Sub() form.MenuItem3.PerformClick())
+        Use(Sub() popUp.MenuItem3.PerformClick())
         Assert.True(program.Join(10000))
         Assert.False(Tray.Visible)
     End Sub
@@ -165,10 +165,10 @@ Public Class Form1Tests
     <Fact>
     Public Sub PopUpHidesWhenItLosesFocus()
         Start("80008000")
-        WaitFor(Function() Form.ActiveForm Is form)
+        WaitFor(Function() Form.ActiveForm Is popUp)
         Dim other As New Form()
         Use(Sub() other.Show())
-        WaitFor(Function() Not form.Visible)
+        WaitFor(Function() Not popUp.Visible)
         Use(Sub() other.Close())
     End Sub
 End Class
