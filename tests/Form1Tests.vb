@@ -127,6 +127,7 @@ Public Class Form1Tests
         Start("80008000")
         Use(Sub() popUp.CheckBox1.CheckState = CheckState.Checked)
         Assert.Equal("00000000", File.ReadAllText("volume"))
+        Assert.Equal(48, popUp.TrackBar1.Value)
         Assert.True(TrayShows(My.Resources.muted))
         Use(Sub() popUp.TrackBar1.Value = 72)
         Assert.Equal("00000000", File.ReadAllText("volume"))
