@@ -32,6 +32,7 @@ Public Class Form1
         If (res <> 0) Then
             MsgBox("This device is not supported by this program")
             Me.Close()
+            Exit Sub
         End If
         Dim arrb() As Byte = BitConverter.GetBytes(val)
         Dim leftVol As UInt16 = BitConverter.ToUInt16(arrb, 0)
@@ -55,13 +56,17 @@ Public Class Form1
         If (res <> 0) Then
             MsgBox("This device is not supported by this program")
             Me.Close()
+            Exit Sub
         End If
         Dim arrb() As Byte = BitConverter.GetBytes(val)
         Dim leftVol As UInt16 = BitConverter.ToUInt16(arrb, 0)
         Dim rightVol As UInt16 = BitConverter.ToUInt16(arrb, 2)
         Dim valmap As Integer = CInt((((leftVol - 0) / (65536) * (96))) + (0))
-        TrackBar1.Value = valmap
-        lastVal = valmap
+        ' While muted the device reads zero, so the slider keeps the level that unmuting restores.
+        If (valmap > 0 Or Not muted) Then
+            TrackBar1.Value = valmap
+            lastVal = valmap
+        End If
         ' The device has volume again, so mute is cleared. Unchecking fires CheckStateChanged,
         ' which rewrites the slider volume.
         If (valmap > 0 And muted) Then

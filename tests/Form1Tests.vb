@@ -135,6 +135,8 @@ Public Class Form1Tests
         Assert.Equal("BFFFBFFF", File.ReadAllText("volume"))
         Assert.True(TrayShows(My.Resources.audio))
         Use(Sub() popUp.CheckBox1.CheckState = CheckState.Checked)
+        ClickTray()
+        Assert.Equal(72, popUp.TrackBar1.Value)
         File.WriteAllText("volume", "00008000")
         ClickTray()
         Assert.False(popUp.CheckBox1.Checked)
