@@ -96,7 +96,7 @@ Public Class Form1
     End Sub
 
     Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
-        MsgBox("Made by Example Author (c) 2022" + Chr(13) + Chr(10) + "http://author.example")
+        MsgBox("Made by Example Author (c) 2022" + vbCrLf + "http://author.example")
     End Sub
 
     Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
