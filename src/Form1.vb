@@ -39,7 +39,7 @@ Public Class Form1
         Dim rightVol As UInt16 = BitConverter.ToUInt16(arrb, 2)
         ' Only the low word (left channel) is used. It maps 0..65535 onto the 0..96 slider, so
         ' 65535 gives 95.998, which rounds to 96, and 32768 gives 48.
-        Dim valmap As Integer = CInt((((leftVol - 0) / (65536) * (96))) + (0))
+        Dim valmap As Integer = CInt(leftVol / 65536 * TrackBar1.Maximum)
         TrackBar1.Value = valmap
         lastVal = valmap
         AddHandler ni.Click, AddressOf ni_Click
@@ -61,7 +61,7 @@ Public Class Form1
         Dim arrb() As Byte = BitConverter.GetBytes(val)
         Dim leftVol As UInt16 = BitConverter.ToUInt16(arrb, 0)
         Dim rightVol As UInt16 = BitConverter.ToUInt16(arrb, 2)
-        Dim valmap As Integer = CInt((((leftVol - 0) / (65536) * (96))) + (0))
+        Dim valmap As Integer = CInt(leftVol / 65536 * TrackBar1.Maximum)
         ' While muted the device reads zero, so the slider keeps the level that unmuting restores.
         If (valmap > 0 Or Not muted) Then
             TrackBar1.Value = valmap
@@ -127,7 +127,7 @@ Public Class Form1
 
         ' This is the inverse of the load mapping. A value of 96 gives 65535, and 48 gives
         ' 32767.5, which CInt rounds to even, so 32768.
-        Dim valm As Integer = CInt(((TrackBar1.Value - 0) / (96) * (65535)) + (0))
+        Dim valm As Integer = CInt(TrackBar1.Value / TrackBar1.Maximum * UInt16.MaxValue)
         Dim valuel As UInt16 = CType(valm, UInt16)
         Dim valueh As UInt16 = CType(valm, UInt16)
         ' The same level goes in both words, because waveOutSetVolume takes the left channel in
@@ -147,7 +147,7 @@ Public Class Form1
         Else
             ni.Icon = My.Resources.audio
             '            handling sound
-            Dim valm As Integer = CInt(((TrackBar1.Value - 0) / (96) * (65535)) + (0))
+            Dim valm As Integer = CInt(TrackBar1.Value / TrackBar1.Maximum * UInt16.MaxValue)
             Dim valuel As UInt16 = CType(valm, UInt16)
             Dim valueh As UInt16 = CType(valm, UInt16)
             Dim resultValue As UInteger = CUInt(valueh) << 16 Or valuel
