@@ -36,7 +36,6 @@ Public Class Form1
         End If
         Dim arrb() As Byte = BitConverter.GetBytes(val)
         Dim leftVol As UInt16 = BitConverter.ToUInt16(arrb, 0)
-        Dim rightVol As UInt16 = BitConverter.ToUInt16(arrb, 2)
         ' Only the low word (left channel) is used. It maps 0..65535 onto the 0..96 slider, so
         ' 65535 gives 95.998, which rounds to 96, and 32768 gives 48.
         Dim valmap As Integer = CInt(leftVol / 65536 * TrackBar1.Maximum)
@@ -60,7 +59,6 @@ Public Class Form1
         End If
         Dim arrb() As Byte = BitConverter.GetBytes(val)
         Dim leftVol As UInt16 = BitConverter.ToUInt16(arrb, 0)
-        Dim rightVol As UInt16 = BitConverter.ToUInt16(arrb, 2)
         Dim valmap As Integer = CInt(leftVol / 65536 * TrackBar1.Maximum)
         ' While muted the device reads zero, so the slider keeps the level that unmuting restores.
         If (valmap > 0 Or Not muted) Then
@@ -85,10 +83,7 @@ Public Class Form1
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim p As Point
-        p.X = 0
-        p.Y = 0
-        ContextMenu1.Show(Button1, p)
+        ContextMenu1.Show(Button1, New Point(0, 0))
     End Sub
 
     Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
@@ -133,7 +128,7 @@ Public Class Form1
         ' The same level goes in both words, because waveOutSetVolume takes the left channel in
         ' the low word and the right channel in the high word.
         Dim resultValue As UInteger = CUInt(valueh) << 16 Or valuel
-        Dim res As Integer = waveOutSetVolume(IntPtr.Zero, resultValue)
+        waveOutSetVolume(IntPtr.Zero, resultValue)
     End Sub
 
     Private Sub CheckBox1_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckStateChanged
@@ -142,7 +137,7 @@ Public Class Form1
             muted = True
             ' Writing 0 silences both channels but leaves the slider where it was, so unmuting can
             ' restore it.
-            Dim res As Integer = waveOutSetVolume(IntPtr.Zero, 0)
+            waveOutSetVolume(IntPtr.Zero, 0)
             ni.Icon = My.Resources.muted
         Else
             ni.Icon = My.Resources.audio
@@ -151,7 +146,7 @@ Public Class Form1
             Dim valuel As UInt16 = CType(valm, UInt16)
             Dim valueh As UInt16 = CType(valm, UInt16)
             Dim resultValue As UInteger = CUInt(valueh) << 16 Or valuel
-            Dim res As Integer = waveOutSetVolume(IntPtr.Zero, resultValue)
+            waveOutSetVolume(IntPtr.Zero, resultValue)
             muted = False
         End If
     End Sub
